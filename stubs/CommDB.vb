@@ -313,7 +313,7 @@ Namespace CommDB
         Private Function 期首月(ByVal intNo As Integer, ByVal intLen As Integer) As Integer
             Dim int期首 As Integer = If(mint期首 >= 1 And mint期首 <= 12, mint期首, 1)
             Dim intFrom As Integer = intNo - (((intNo - (int期首 - 1)) Mod 12) + 12) Mod 12
-            Return intFrom + (intNo - intFrom) \ intLen * intLen
+            Return intFrom + ((intNo - intFrom) \ intLen) * intLen
         End Function
 
         Private Function 月末(ByVal intNo As Integer) As Date
