@@ -15,6 +15,24 @@ Public Module ProgramRunner
     ''' <summary>Texts of the message boxes shown during the last run, in order.</summary>
     Public Messages As New List(Of String)
     Private mstrIniTemplate As String
+    Private ReadOnly mdicDialogs As New Dictionary(Of String, Action(Of Form))
+
+    ''' <summary>Answers the next dialog form of the given type name, once it shows, with the action.</summary>
+    Public Sub WhenShown(ByVal strTypeName As String, ByVal act As Action(Of Form))
+        mdicDialogs(strTypeName) = act
+    End Sub
+
+    ''' <summary>Answers the next save dialog by typing the file name and pressing Save, or Cancel when it is Nothing.</summary>
+    Public Sub SaveAs(ByVal strFile As String)
+        WhenShown("DialogForm", Sub(f)
+                                    If strFile Is Nothing Then
+                                        CType(f.CancelButton, Button).PerformClick()
+                                    Else
+                                        f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = strFile
+                                        CType(f.AcceptButton, Button).PerformClick()
+                                    End If
+                                End Sub)
+    End Sub
 
     ''' <summary>Runs SQL against the test database.</summary>
     Public Sub Sql(ByVal ParamArray strSQL() As String)
@@ -62,6 +80,7 @@ Public Module ProgramRunner
         gdtbH65 = New DataTable : gdtbH11 = New DataTable : gdtbH55 = New DataTable
         gbln表示完了 = False
         Messages.Clear()
+        mdicDialogs.Clear()
 
         Dim frmRange = gFrmプリント範囲
         Dim blnDone As Boolean = False
@@ -72,14 +91,16 @@ Public Module ProgramRunner
         AddHandler tmr.Tick,
             Sub()
                 AnswerMessageBoxes()
+                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                    Dim act As Action(Of Form) = Nothing
+                    If f.Visible AndAlso mdicDialogs.TryGetValue(f.GetType().Name, act) Then
+                        mdicDialogs.Remove(f.GetType().Name)
+                        act(f)
+                    End If
+                Next
                 If Not blnStepped AndAlso frmRange.Visible AndAlso gbln表示完了 Then
                     blnStepped = True
-                    tmr.Stop()
-                    Try
-                        steps(frmRange)
-                    Finally
-                        tmr.Start()
-                    End Try
+                    steps(frmRange)
                 End If
             End Sub
         tmr.Start()
