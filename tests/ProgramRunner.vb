@@ -88,7 +88,10 @@ Public Module ProgramRunner
         AddHandler frm.FormClosed, Sub() blnDone = True
         Dim tmr As New Timer With {.Interval = 100}
         Dim blnStepped As Boolean = False
-        AddHandler tmr.Tick,
+        ' One timer answers dialogs, the other runs the steps: a step waiting in a dialog keeps its
+        ' own timer busy.
+        Dim tmrAnswer As New Timer With {.Interval = 100}
+        AddHandler tmrAnswer.Tick,
             Sub()
                 AnswerMessageBoxes()
                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
@@ -98,11 +101,15 @@ Public Module ProgramRunner
                         act(f)
                     End If
                 Next
+            End Sub
+        AddHandler tmr.Tick,
+            Sub()
                 If Not blnStepped AndAlso frmRange.Visible AndAlso gbln表示完了 Then
                     blnStepped = True
                     steps(frmRange)
                 End If
             End Sub
+        tmrAnswer.Start()
         tmr.Start()
         Dim dtEnd = Now.AddSeconds(intTimeoutSec)
         Try
@@ -117,6 +124,7 @@ Public Module ProgramRunner
             Threading.Thread.Sleep(10)
         Loop
         tmr.Dispose()
+        tmrAnswer.Dispose()
         ' Mono keeps a form closed during its Load among the open forms; the next run starts clean.
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             f.Dispose()
