@@ -11,12 +11,8 @@ Public Class SettingsTests
                                                      f.Controls.OfType(Of ComboBox)().Single().Text = "TEST-PRINTER"
                                                      CType(f.AcceptButton, Button).PerformClick()
                                                  End Sub)
-                       ' Posted, so the dialog opens after this step's timer tick: Mono does not fire a timer again
-                       ' inside its own Tick, and the runner answers dialogs from that tick.
-                       frm.BeginInvoke(Sub()
-                                           PressKey(frm, 17)
-                                           PressKey(frm, 1)
-                                       End Sub)
+                       PressKey(frm, 17)
+                       PressKey(frm, 1)
                    End Sub)
 
         Dim xml As mFrmSK5106.XmlData
