@@ -125,10 +125,16 @@ Public Module ProgramRunner
         Loop
         tmr.Dispose()
         tmrAnswer.Dispose()
-        ' Mono keeps a form closed during its Load among the open forms; the next run starts clean.
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            f.Dispose()
+        ' The dialogs the range form owned go before it: Mono's finalizer of an owned dialog would lay
+        ' out its owner again, fonts and all, after they are gone.
+        DisposeOwned(frmRange)
+    End Sub
+
+    Private Sub DisposeOwned(ByVal frm As Form)
+        For Each f In frm.OwnedForms
+            DisposeOwned(f)
         Next
+        frm.Dispose()
     End Sub
 
     ''' <summary>Waits, keeping the screen alive, until the condition holds.</summary>
