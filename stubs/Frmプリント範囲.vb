@@ -529,12 +529,11 @@ Namespace Frmプリント範囲
             RaiseEvent Frmプリント範囲_Lost(intR)
         End Sub
 
-        ''' <summary>Enter in a box raises TxtIn and moves to the next box.</summary>
+        ''' <summary>Enter in a box raises TxtIn.</summary>
         Private Sub subTxt_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
             If e.KeyCode <> Keys.Enter Then Exit Sub
             e.SuppressKeyPress = True
             RaiseEvent Frmプリント範囲_TxtIn(CInt(CType(sender, Control).Tag))
-            SelectNextControl(CType(sender, Control), True, True, True, True)
         End Sub
 
         Private Sub subTxt_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
