@@ -3,6 +3,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 pg_ctlcluster 15 main start 2>/dev/null || true
+PGPASSWORD=sk5106 psql -h localhost -U sk5106 -d sk5106 -c "" >/dev/null 2>&1 || bash stubs/db/setup.sh
 dotnet build src/SK5106.vbproj -nologo -v q >/dev/null
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99
