@@ -122,17 +122,14 @@ Namespace Frmプリント範囲
     Public Structure udtTENPO_SET
         Public blnTSEL As Boolean
         Public intCd As Integer
-        Public strName As String
     End Structure
     Public Structure udtBUMON_SET
         Public blnBSEL As Boolean
         Public intCd As Integer
-        Public strName As String
     End Structure
     Public Structure udtSEL_SET
         Public blnSEL As Boolean
         Public intCd As Integer
-        Public strName As String
     End Structure
 
     Public Class mFrmプリント範囲

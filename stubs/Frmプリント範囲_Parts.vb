@@ -21,7 +21,7 @@ Namespace Frmプリント範囲
         End Sub
 
         Protected MustOverride Sub sub初期化(ByVal intMax As Integer)
-        Protected MustOverride Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer, ByVal strName As String)
+        Protected MustOverride Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer)
         Protected MustOverride Sub sub選択(ByVal intI As Integer, ByVal blnSel As Boolean)
 
         ''' <summary>Loads every (code, name) row that strSQL returns, in its order, all unticked.</summary>
@@ -39,7 +39,7 @@ Namespace Frmプリント範囲
             Items.Clear()
             sub初期化(lstCd.Count)
             For intI = 0 To lstCd.Count - 1
-                sub設定(intI, lstCd(intI), lstNm(intI))
+                sub設定(intI, lstCd(intI))
                 Items.Add(lstCd(intI) & " " & lstNm(intI), False)
             Next
         End Sub
@@ -58,9 +58,8 @@ Namespace Frmプリント範囲
             mintTenpo_Max = intMax
             ReDim mudtTENPO_SET(intMax - 1)
         End Sub
-        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer, ByVal strName As String)
+        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer)
             mudtTENPO_SET(intI).intCd = intCd
-            mudtTENPO_SET(intI).strName = strName
         End Sub
         Protected Overrides Sub sub選択(ByVal intI As Integer, ByVal blnSel As Boolean)
             mudtTENPO_SET(intI).blnTSEL = blnSel
@@ -75,9 +74,8 @@ Namespace Frmプリント範囲
             mintBumon_Max = intMax
             ReDim mudtBUMON_SET(intMax - 1)
         End Sub
-        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer, ByVal strName As String)
+        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer)
             mudtBUMON_SET(intI).intCd = intCd
-            mudtBUMON_SET(intI).strName = strName
         End Sub
         Protected Overrides Sub sub選択(ByVal intI As Integer, ByVal blnSel As Boolean)
             mudtBUMON_SET(intI).blnBSEL = blnSel
@@ -92,9 +90,8 @@ Namespace Frmプリント範囲
             mintSiire_Max = intMax
             ReDim mudtSiire_SET(intMax - 1)
         End Sub
-        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer, ByVal strName As String)
+        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer)
             mudtSiire_SET(intI).intCd = intCd
-            mudtSiire_SET(intI).strName = strName
         End Sub
         Protected Overrides Sub sub選択(ByVal intI As Integer, ByVal blnSel As Boolean)
             mudtSiire_SET(intI).blnSEL = blnSel
@@ -109,9 +106,8 @@ Namespace Frmプリント範囲
             mintmaker_Max = intMax
             ReDim mudtmaker_SET(intMax - 1)
         End Sub
-        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer, ByVal strName As String)
+        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer)
             mudtmaker_SET(intI).intCd = intCd
-            mudtmaker_SET(intI).strName = strName
         End Sub
         Protected Overrides Sub sub選択(ByVal intI As Integer, ByVal blnSel As Boolean)
             mudtmaker_SET(intI).blnSEL = blnSel
@@ -126,9 +122,8 @@ Namespace Frmプリント範囲
             mintKisetu_Max = intMax
             ReDim mudtKISETU_SET(intMax - 1)
         End Sub
-        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer, ByVal strName As String)
+        Protected Overrides Sub sub設定(ByVal intI As Integer, ByVal intCd As Integer)
             mudtKISETU_SET(intI).intCd = intCd
-            mudtKISETU_SET(intI).strName = strName
         End Sub
         Protected Overrides Sub sub選択(ByVal intI As Integer, ByVal blnSel As Boolean)
             mudtKISETU_SET(intI).blnSEL = blnSel
