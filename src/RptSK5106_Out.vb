@@ -130,10 +130,9 @@ Public Class RptSK5106_Out
             ' the five groups below.
             Fields("ALL_TENPO").Value = gFnc店舗名称取得(CInt(Row_M("ALL_TENPO")))
             ' Sales are shown in thousands. For example, 1,234,567 divided by 1000 is 1234.567,
-            ' and "#,##0" rounds it to "1,235". CInt throws for values outside the Integer range,
-            ' beyond about 2.1 billion.
-            Fields("ALL_URKEI").Value = Format((CInt(Row_M("ALL_URKEI")) / 1000), "#,##0")
-            Fields("ALL_KOSU").Value = Format(CInt(Row_M("ALL_KOSU")), "#,##0")
+            ' and "#,##0" rounds it to "1,235".
+            Fields("ALL_URKEI").Value = Format((CDec(Row_M("ALL_URKEI")) / 1000), "#,##0")
+            Fields("ALL_KOSU").Value = Format(CDec(Row_M("ALL_KOSU")), "#,##0")
         End If
 
         If CInt(Row_M("NEB_TENPO")) = 0 Then
@@ -142,8 +141,8 @@ Public Class RptSK5106_Out
             Me.NEB_KOSU.Visible = False
         Else
             Fields("NEB_TENPO").Value = gFnc店舗名称取得(CInt(Row_M("NEB_TENPO")))
-            Fields("NEB_URKEI").Value = Format((CInt(Row_M("NEB_URKEI")) / 1000), "#,##0")
-            Fields("NEB_KOSU").Value = Format(CInt(Row_M("NEB_KOSU")), "#,##0")
+            Fields("NEB_URKEI").Value = Format((CDec(Row_M("NEB_URKEI")) / 1000), "#,##0")
+            Fields("NEB_KOSU").Value = Format(CDec(Row_M("NEB_KOSU")), "#,##0")
         End If
 
         If CInt(Row_M("H65_TENPO")) = 0 Then
@@ -152,8 +151,8 @@ Public Class RptSK5106_Out
             Me.H65_KOSU.Visible = False
         Else
             Fields("H65_TENPO").Value = gFnc店舗名称取得(CInt(Row_M("H65_TENPO")))
-            Fields("H65_URKEI").Value = Format((CInt(Row_M("H65_URKEI")) / 1000), "#,##0")
-            Fields("H65_KOSU").Value = Format(CInt(Row_M("H65_KOSU")), "#,##0")
+            Fields("H65_URKEI").Value = Format((CDec(Row_M("H65_URKEI")) / 1000), "#,##0")
+            Fields("H65_KOSU").Value = Format(CDec(Row_M("H65_KOSU")), "#,##0")
         End If
 
         If CInt(Row_M("H11_TENPO")) = 0 Then
@@ -162,8 +161,8 @@ Public Class RptSK5106_Out
             Me.H11_KOSU.Visible = False
         Else
             Fields("H11_TENPO").Value = gFnc店舗名称取得(CInt(Row_M("H11_TENPO")))
-            Fields("H11_URKEI").Value = Format((CInt(Row_M("H11_URKEI")) / 1000), "#,##0")
-            Fields("H11_KOSU").Value = Format(CInt(Row_M("H11_KOSU")), "#,##0")
+            Fields("H11_URKEI").Value = Format((CDec(Row_M("H11_URKEI")) / 1000), "#,##0")
+            Fields("H11_KOSU").Value = Format(CDec(Row_M("H11_KOSU")), "#,##0")
         End If
 
         If CInt(Row_M("H55_TENPO")) = 0 Then
@@ -172,8 +171,8 @@ Public Class RptSK5106_Out
             Me.H55_KOSU.Visible = False
         Else
             Fields("H55_TENPO").Value = gFnc店舗名称取得(CInt(Row_M("H55_TENPO")))
-            Fields("H55_URKEI").Value = Format((CInt(Row_M("H55_URKEI")) / 1000), "#,##0")
-            Fields("H55_KOSU").Value = Format(CInt(Row_M("H55_KOSU")), "#,##0")
+            Fields("H55_URKEI").Value = Format((CDec(Row_M("H55_URKEI")) / 1000), "#,##0")
+            Fields("H55_KOSU").Value = Format(CDec(Row_M("H55_KOSU")), "#,##0")
         End If
 
         ' The index moves forward only after the row is filled, so the next call reads the next

@@ -1025,33 +1025,33 @@ Partial Public Class mFrmSK5106
 
             drMAIN = gdtbMain.Rows(intI)
             strData = ""
-            ' CInt rounds Decimal amounts to whole numbers and throws above the Int32 range. A
-            ' rank with no store for an item writes 0 and the name looked up for store 0.
+            ' "#0" writes the Decimal amounts as whole numbers. A rank with no store for an item
+            ' writes 0 and the name looked up for store 0.
             strData = strData & Format(CInt(drMAIN.Item("LANK")), "0") & ","
             strData = strData & Format(CInt(drMAIN.Item("ALL_TENPO")), "#0") & ","
             strData = strData & gFnc店舗名称取得(CInt(drMAIN.Item("ALL_TENPO"))) & ","
-            strData = strData & Format(CInt(drMAIN.Item("ALL_URKEI")), "#0") & ","
-            strData = strData & Format(CInt(drMAIN.Item("ALL_KOSU")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("ALL_URKEI")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("ALL_KOSU")), "#0") & ","
 
             strData = strData & Format(CInt(drMAIN.Item("NEB_TENPO")), "#0") & ","
             strData = strData & gFnc店舗名称取得(CInt(drMAIN.Item("NEB_TENPO"))) & ","
-            strData = strData & Format(CInt(drMAIN.Item("NEB_URKEI")), "#0") & ","
-            strData = strData & Format(CInt(drMAIN.Item("NEB_KOSU")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("NEB_URKEI")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("NEB_KOSU")), "#0") & ","
 
             strData = strData & Format(CInt(drMAIN.Item("H65_TENPO")), "#0") & ","
             strData = strData & gFnc店舗名称取得(CInt(drMAIN.Item("H65_TENPO"))) & ","
-            strData = strData & Format(CInt(drMAIN.Item("H65_URKEI")), "#0") & ","
-            strData = strData & Format(CInt(drMAIN.Item("H65_KOSU")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("H65_URKEI")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("H65_KOSU")), "#0") & ","
 
             strData = strData & Format(CInt(drMAIN.Item("H11_TENPO")), "#0") & ","
             strData = strData & gFnc店舗名称取得(CInt(drMAIN.Item("H11_TENPO"))) & ","
-            strData = strData & Format(CInt(drMAIN.Item("H11_URKEI")), "#0") & ","
-            strData = strData & Format(CInt(drMAIN.Item("H11_KOSU")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("H11_URKEI")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("H11_KOSU")), "#0") & ","
 
             strData = strData & Format(CInt(drMAIN.Item("H55_TENPO")), "#0") & ","
             strData = strData & gFnc店舗名称取得(CInt(drMAIN.Item("H55_TENPO"))) & ","
-            strData = strData & Format(CInt(drMAIN.Item("H55_URKEI")), "#0") & ","
-            strData = strData & Format(CInt(drMAIN.Item("H55_KOSU")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("H55_URKEI")), "#0") & ","
+            strData = strData & Format(CDec(drMAIN.Item("H55_KOSU")), "#0") & ","
 
             ' Writing stops at the first failed line. Lines already written stay in the file.
             If FncCSV_Write(strData) = False Then
@@ -1365,8 +1365,8 @@ Partial Public Class mFrmSK5106
     Private Sub subRowData_Uriage_Syori(ByVal intType As Integer, ByVal dRow As DataRow)
         gItemData.intTENPO = CInt(dRow.Item("GTENPO"))
         gItemData.intBUMON = CInt(dRow.Item("GBUMON"))
-        gItemData.decURKEI = CInt(dRow.Item("URIALL_URKEI"))
-        gItemData.decKOSU = CInt(dRow.Item("URIALL_KOSU"))
+        gItemData.decURKEI = CDec(dRow.Item("URIALL_URKEI"))
+        gItemData.decKOSU = CDec(dRow.Item("URIALL_KOSU"))
 
         Dim intI As Integer
         ' Slot 0 is never checked. The first slot whose code matches decides which of the five
