@@ -697,10 +697,10 @@ Public Class RptSK5106_Out
                             End If
                             dtbTitle.Rows.Add(dr)
                         End If
-                        ' A flag of 10 adds a row reading 自由選択 with no To part. Because the test
-                        ' above also passes whenever gintIni処理店舗 differs from 99999, item 1 can
-                        ' add two rows with the same POSY.
-                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 10 Then
+                        ' A flag of 10 or 11 adds a row reading 自由選択 with no To part. Because the
+                        ' test above also passes whenever gintIni処理店舗 differs from 99999, item 1
+                        ' can add two rows with the same POSY.
+                        If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                             '検索条件あり
                             intJ = intJ + 1
                             dr = dtbTitle.NewRow
