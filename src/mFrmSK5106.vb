@@ -2402,6 +2402,7 @@ Partial Public Class mFrmSK5106
                 Case 17
                     frm設定 = New FrmSK5106_設定
                     frm設定.ShowDialog()
+                    frm設定.Dispose()
                     frm設定 = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
@@ -2424,6 +2425,7 @@ Partial Public Class mFrmSK5106
                                 ' PDF, as set in this Select.
                                 gintPrintType = 1
                                 frmRptPrint.ShowDialog()
+                                frmRptPrint.Dispose()
                                 frmRptPrint = Nothing
                             End If
                         End If
@@ -2446,6 +2448,7 @@ Partial Public Class mFrmSK5106
                                 .CntFP.cntsubFP_Disp(5)
                                 .CntFP.Refresh()
                                 frmRptPrint.ShowDialog()
+                                frmRptPrint.Dispose()
                                 frmRptPrint = Nothing
                                 With gobjCommDB
                                     If .FncGET_MSG(25, 25) = True Then
@@ -2477,6 +2480,7 @@ Partial Public Class mFrmSK5106
                                 If intStatus = 0 Then
                                     gintPrintType = 3
                                     frmRptPrint.ShowDialog()
+                                    frmRptPrint.Dispose()
                                     frmRptPrint = Nothing
                                 End If
                             End If
