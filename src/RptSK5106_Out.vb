@@ -25,9 +25,9 @@ Public Class RptSK5106_Out
     ''' inside New. gdtbMain must hold every row before construction: rows added later never print,
     ''' and a table that is Nothing makes construction fail.
     ''' </summary>
-    Dim mintDitailMax As Integer = gdtbMain.Rows.Count
+    Dim mintDetailMax As Integer = gdtbMain.Rows.Count
 
-    Private Sub RptSK5105_Out_DataInitialize(ByVal sender As Object, ByVal eArgs As System.EventArgs) Handles Me.DataInitialize
+    Private Sub RptSK5106_Out_DataInitialize(ByVal sender As Object, ByVal eArgs As System.EventArgs) Handles Me.DataInitialize
         '第1ページの時合計欄を出力
         If gintIniTotalPage = 1 Then
             ' When gintIniTotalPage is 1, the page box and its range sign are hidden, lblPage
@@ -82,14 +82,14 @@ Public Class RptSK5106_Out
 
         ' Progress slot 0 holds the total row count. Slot 1 is updated with rows done in
         ' FetchData.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
     End Sub
 
-    Private Sub RptSK5105_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
+    Private Sub RptSK5106_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
         ' mintI counts the rows already fetched. Once it passes the last index the report ends. An
         ' empty gdtbMain ends on the first call, so no detail row prints.
-        If mintI > (mintDitailMax - 1) Then
+        If mintI > (mintDetailMax - 1) Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -442,7 +442,7 @@ Public Class RptSK5106_Out
 
         '検索範囲処理
         '1帳票専用タイトルテーブル構造設定
-        subdtbTilet_New_Set(dtbTitle)
+        subdtbTitle_New_Set(dtbTitle)
 
         '検索条件格納処理
         intJ = -1
@@ -628,11 +628,11 @@ Public Class RptSK5106_Out
     '********************************************************************************
     '*  処理概要　：　帳票格納用テンポラリテーブルの作成と初期値の設定
     '*            　
-    '*  関数名　  ：　subdtbTilet_New_Set
+    '*  関数名　  ：　subdtbTitle_New_Set
     '*　処理説明：　定義は初期OPEN時の1回
     '*　　　　　：　内容は検索範囲保存時に1回設定
     '********************************************************************************
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         ' Clear removes rows only, and Columns.Add throws on a column name that already exists.
         ' The table passed in must not have these columns yet.

@@ -1347,11 +1347,11 @@ Partial Public Class mFrmSK5106
     ''' </summary>
     Private Sub subdtbData_To_dtbSUB_URIAGE(ByVal intType As Integer)
         Dim intI As Integer
-        Dim intRUM As Integer
+        Dim intRecMax As Integer
         Dim dRow As DataRow
         With gFrm集計明細
-            intRUM = .gudtOutTable_1.Rows.Count
-            For intI = 0 To intRUM - 1
+            intRecMax = .gudtOutTable_1.Rows.Count
+            For intI = 0 To intRecMax - 1
                 dRow = .gudtOutTable_1.Rows(intI)
                 subRowData_Uriage_Syori(intType, dRow)
             Next
