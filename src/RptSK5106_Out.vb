@@ -434,7 +434,6 @@ Public Class RptSK5106_Out
     '********************************************************************************
     Private Sub sub検索条件設定処理()
         Dim dtbTitle As New DataTable
-        Dim dtbsort As DataTable
         Dim strSort As String
         Dim intJ As Integer
 

@@ -607,11 +607,8 @@ Partial Public Class mFrmSK5106
     ''' and non-numeric text throws.
     ''' </summary>
     Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim EditCount As Integer
         Dim Index As Integer
-        Index = 0
 
-        EditCount = 1
         For Index = intI To intI
             gudtチェックボックス項目Data(Index).mintFlag = strData(1)
             gudtチェックボックス項目Data(Index).mstrGbxNm = strData(2)
@@ -666,11 +663,8 @@ Partial Public Class mFrmSK5106
     ''' Same layout and conversion rules as the check box parser, written to the radio slots.
     ''' </summary>
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim EditCount As Integer
         Dim Index As Integer
-        Index = 0
 
-        EditCount = 1
         For Index = intI To intI
             gudtラジオボックス項目Data(Index).mintFlag = strData(1)
             gudtラジオボックス項目Data(Index).mstrGbxNm = strData(2)
@@ -726,11 +720,8 @@ Partial Public Class mFrmSK5106
     ''' fields or indexing throws.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim EditCount As Integer
         Dim Index As Integer
-        Index = 0
 
-        EditCount = 1
         For Index = intI To intI
             gudt項目Data(Index).mstrName = strData(1)
             gudt項目Data(Index).mintFlag = strData(2)
@@ -776,7 +767,6 @@ Partial Public Class mFrmSK5106
     Private Sub subＣｏｍｍａｎｄ項目定義変換処理(ByVal strData() As String)
         Dim EditCount As Integer
         Dim Index As Integer
-        Index = 0
 
         EditCount = strData.GetUpperBound(0)
         For Index = 0 To EditCount
@@ -798,11 +788,8 @@ Partial Public Class mFrmSK5106
     ''' Reads header names 1 to 30 of one line, so the line needs at least 31 fields.
     ''' </summary>
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim EditCount As Integer
         Dim Index As Integer
-        Index = 0
 
-        EditCount = 255
         For Index = intI To intI
             gudt帳票ヘッダー項目Data(Index).mstrHeaderNm1 = strData(1)
             gudt帳票ヘッダー項目Data(Index).mstrHeaderNm2 = strData(2)
@@ -844,7 +831,6 @@ Partial Public Class mFrmSK5106
     ''' rows. Status 0 writes the file; 1, 2 and any other status show messages 21, 22 and 20.
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
-        Dim work_Path As String
         Dim work_Status As Integer
 
         With gobjCommDB
@@ -869,7 +855,6 @@ Partial Public Class mFrmSK5106
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
 
         gobjCommDB.pfcCSV_Write_Main()
-        work_Path = gobjCommDB.mstrCSV_Write_File_Name
         work_Status = gobjCommDB.mintCSV_Write_Status
 
         If work_Status = 0 Then
@@ -1081,7 +1066,6 @@ Partial Public Class mFrmSK5106
     ''' builds the report only on status 0. The PDF folder is always the fixed one.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim work_Path As String
         Dim work_Status As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -1091,7 +1075,6 @@ Partial Public Class mFrmSK5106
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
 
         gobjCommDB.pfcCSV_Write_Main()
-        work_Path = gobjCommDB.mstrCSV_Write_File_Name
         work_Status = gobjCommDB.mintCSV_Write_Status
 
         If work_Status = 0 Then
@@ -1810,7 +1793,6 @@ Partial Public Class mFrmSK5106
 
         FncBUMON_CHECK = True
         ReDim gintBUMON(6)
-        intCnt = 0
 
         For intI = 0 To gFrmプリント範囲.gFrm部門選択.mintBumon_Max - 1
             If gFrmプリント範囲.gFrm部門選択.mudtBUMON_SET(intI).blnBSEL = True Then
@@ -2485,9 +2467,7 @@ Partial Public Class mFrmSK5106
                                 End If
                             End If
                         Else
-                            With gobjCommDB
-                                gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
-                            End With
+                            gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
                             .CntFP.cntsubFP_Disp(5)
                         End If
                     End If
@@ -2508,7 +2488,6 @@ Partial Public Class mFrmSK5106
                     End If
             End Select
         End With
-        e = 0
     End Sub
 
 #End Region
