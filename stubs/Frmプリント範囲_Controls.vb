@@ -1,5 +1,5 @@
-' Stand-in for the suite's range form library (Frmプリント範囲), part 2: the header and function-key
-' panels of the range form and its free selection lists.
+' Stand-in for the suite's range form library (Frmプリント範囲): the range form's controls, its header
+' and function-key panels and its free selection lists.
 Imports Npgsql
 
 Namespace Frmプリント範囲
